@@ -17,11 +17,12 @@ Public Class CsvToTsvConverter
         Dim log As New ConvertFileLogTraceListener(logDirPath, logBaseName)
         Try
             Dim records = File.ReadAllLines(srcPath)
+            Dim headerFieldCount = records(0).Split(","c).Length
             Dim result = 0
             Using output As New StreamWriter(outputPath)
                 For i = 0 To records.Length - 1
                     Dim fields = records(i).Split(","c)
-                    If fields.Length <> records(0).Split(","c).Length Then
+                    If fields.Length <> headerFieldCount Then
                         log.WriteRecordError(i + 1, records(i), "field count differs from the header's")
                         result = 1
                     End If
